@@ -79,6 +79,7 @@ Public Class Installer
         MessageBox.Show("An error occured. Try again.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
     End Sub
     Public Function VerifyDevice() As Boolean
+        DeviceID = 0
         For I = 0 To (DevicesList.Items.Count - 1)
             If DevicesList.Items.Item(I).Checked = True Then
                 DeviceID = DevicesList.Items.Item(I).Text
