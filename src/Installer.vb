@@ -218,6 +218,12 @@ Public Class Installer
         End If
     End Sub
     Private Sub DonateLnk_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles DonateLnk.LinkClicked
-        Process.Start("http://www.atvlinux.example/donate.php?code=cb-windows&iname=Crystalbuntu%20Development%20Donation")
+        Dim DonateURL As String = "http://www.atvlinux.example/donate.php?code=cb-windows&iname=Crystalbuntu%20Development%20Donation"
+        Try
+            Process.Start(DonateURL)
+        Catch ex As System.ComponentModel.Win32Exception
+            'Mono on Linux no longer hands a web address on to xdg-open by itself
+            Process.Start("xdg-open", DonateURL)
+        End Try
     End Sub
 End Class
