@@ -1,0 +1,34 @@
+Public Class WindowTests
+    <Fact>
+    Public Sub AboutShowsItsTextAndBackBringsTheInstallerBack()
+        Using program As New RunningProgram()
+            program.ClickLink(program.Installer, "AboutLnk")
+            Dim about = program.WaitForWindow("About")
+            Dim text = CType(RunningProgram.Part(about, "abouttb"), RichTextBox)
+            Assert.NotEmpty(program.Read(about, Function() text.Text))
+            Assert.False(program.Read(program.Installer, Function() program.Installer.Visible))
+
+            Dim back = CType(RunningProgram.Part(about, "backbtn"), Button)
+            program.Act(about, AddressOf back.PerformClick)
+            program.WaitForWindow("CrystalHD Linux for AppleTV Installer")
+            Assert.True(program.Read(program.Installer, Function() program.Installer.Visible))
+            Assert.False(program.Read(about, Function() about.Visible))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DonateOpensTheDonationAddressInTheBrowser()
+        Dim log = Path.GetTempFileName()
+        Environment.SetEnvironmentVariable("XDG_OPEN_LOG", log)
+        Environment.SetEnvironmentVariable("PATH", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "stubs") & Path.PathSeparator & Environment.GetEnvironmentVariable("PATH"))
+        Using program As New RunningProgram()
+            program.ClickLink(program.Installer, "DonateLnk")
+            Dim deadline = DateTime.Now.AddSeconds(30)
+            Do While File.ReadAllText(log) = "" AndAlso DateTime.Now < deadline
+                Threading.Thread.Sleep(100)
+            Loop
+            Assert.Equal("http://www.atvlinux.example/donate.php?code=cb-windows&iname=Crystalbuntu%20Development%20Donation", File.ReadAllText(log).Trim())
+        End Using
+        File.Delete(log)
+    End Sub
+End Class
