@@ -124,13 +124,20 @@ Public Class InstallTests
         Assert.Equal("osx", Text.Encoding.UTF8.GetString(InstallOntoTheHardDrive("OSBtn")))
     End Sub
 
+    ' Goes with the drive checked and expects the error that ends a failed download or image step.
+    Private Shared Sub GoEndsInTheError(ByVal program As RunningProgram, ByVal installMethod As String)
+        Choose(program, installMethod, "DevicesList")
+        ClickGo(program)
+        Assert.Equal("An error occured. Try again.", program.CloseMessage("Error"))
+        Assert.Equal("Ready", Status(program))
+        Assert.True(GoEnabled(program))
+    End Sub
+
     <Fact>
     Public Sub GoWithNoDeviceCheckedAsksForOneEvenAfterAnEarlierGo()
         File.Delete(Path.Combine(Server.Images, UsbImage))
         Using program As New RunningProgram("stick")
-            Choose(program, "UsbBtn", "DevicesList")
-            ClickGo(program)
-            program.CloseMessage("Error")
+            GoEndsInTheError(program, "UsbBtn")
             Dim list = CType(RunningProgram.Part(program.Installer, "DevicesList"), ListView)
             program.Read(program.Installer, Function()
                                                 list.Items(0).Checked = False
@@ -146,11 +153,7 @@ Public Class InstallTests
     Public Sub AnImageTheServerLacksEndsInTheErrorMessage()
         File.Delete(Path.Combine(Server.Images, UsbImage))
         Using program As New RunningProgram("stick")
-            Choose(program, "UsbBtn", "DevicesList")
-            ClickGo(program)
-            Assert.Equal("An error occured. Try again.", program.CloseMessage("Error"))
-            Assert.Equal("Ready", Status(program))
-            Assert.True(GoEnabled(program))
+            GoEndsInTheError(program, "UsbBtn")
         End Using
     End Sub
 
@@ -159,10 +162,7 @@ Public Class InstallTests
         Directory.CreateDirectory(Path.GetDirectoryName(Path.Combine(Server.Images, InstallerImage)))
         File.WriteAllText(Path.Combine(Server.Images, InstallerImage), "not a gzip archive")
         Using program As New RunningProgram("disk")
-            Choose(program, "IDEBtn", "DevicesList")
-            ClickGo(program)
-            Assert.Equal("An error occured. Try again.", program.CloseMessage("Error"))
-            Assert.True(GoEnabled(program))
+            GoEndsInTheError(program, "IDEBtn")
         End Using
     End Sub
 End Class
