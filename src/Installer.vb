@@ -119,25 +119,30 @@ Public Class Installer
                 RestoreType = 0
         End Select
         Dim written As UInteger
-        RestoreFile = usbit32.RestoreVolume(DeviceID, RestoreFile, RestoreType, True, True, True, written)
-        GoBtn.Enabled = True
-        ProgBar.Value = 0
-        StatusLbl.Text = "Ready"
-        MessageBox.Show("Congratulations!" & vbNewLine & _
-        "" & vbNewLine & _
-        "The installer successfully imaged your device. You are now ready to load Linux onto your AppleTV:" & vbNewLine & _
-        "" & vbNewLine & _
-        "Plug USB into AppleTV" & vbNewLine & _
-        "Ensure network cable is plugged in" & vbNewLine & _
-        "Turn on AppleTV (plug in/turn socket switch on)" & vbNewLine & _
-        "Wait a few seconds till Tux appears -- if you do not see this, try holding down Menu and - keys for 6 seconds to force reset. If this fails too, try another USB" & vbNewLine & _
-        "" & vbNewLine & _
-        "The first boot will take a long time -- a fresh CrystalHD is compiled and the latest XBMC release is fetched" & vbNewLine & _
-        "Your SSH username and password are: atv:atv" & vbNewLine & _
-        "" & vbNewLine & _
-        "Thank you for using the installer" & vbNewLine & _
-        "Jane Doe" & vbNewLine & _
-        "http://atvlinux.example", "Success", MessageBoxButtons.OK, MessageBoxIcon.Information)
+        If usbit32.RestoreVolume(DeviceID, RestoreFile, RestoreType, True, True, True, written) = False Then
+            Me.Invoke(New MethodInvoker(AddressOf ErrorReset))
+            Return
+        End If
+        Me.Invoke(Sub()
+                      GoBtn.Enabled = True
+                      ProgBar.Value = 0
+                      StatusLbl.Text = "Ready"
+                      MessageBox.Show("Congratulations!" & vbNewLine & _
+                      "" & vbNewLine & _
+                      "The installer successfully imaged your device. You are now ready to load Linux onto your AppleTV:" & vbNewLine & _
+                      "" & vbNewLine & _
+                      "Plug USB into AppleTV" & vbNewLine & _
+                      "Ensure network cable is plugged in" & vbNewLine & _
+                      "Turn on AppleTV (plug in/turn socket switch on)" & vbNewLine & _
+                      "Wait a few seconds till Tux appears -- if you do not see this, try holding down Menu and - keys for 6 seconds to force reset. If this fails too, try another USB" & vbNewLine & _
+                      "" & vbNewLine & _
+                      "The first boot will take a long time -- a fresh CrystalHD is compiled and the latest XBMC release is fetched" & vbNewLine & _
+                      "Your SSH username and password are: atv:atv" & vbNewLine & _
+                      "" & vbNewLine & _
+                      "Thank you for using the installer" & vbNewLine & _
+                      "Jane Doe" & vbNewLine & _
+                      "http://atvlinux.example", "Success", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                  End Sub)
     End Sub
 
     Private Sub restoreprogtmr_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles restoreprogtmr.Tick

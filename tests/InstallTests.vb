@@ -158,6 +158,15 @@ Public Class InstallTests
     End Sub
 
     <Fact>
+    Public Sub ADriveUnpluggedBeforeTheRestoreEndsInTheErrorMessage()
+        Server.Publish(UsbImage, "USB.img", Text.Encoding.ASCII.GetBytes("usb boot image"))
+        Using program As New RunningProgram("stick")
+            File.Delete(Path.Combine(program.Devices, "stick"))
+            GoEndsInTheError(program, "UsbBtn")
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AnInstallerArchiveThatCannotBeExtractedEndsInTheErrorMessage()
         Directory.CreateDirectory(Path.GetDirectoryName(Path.Combine(Server.Images, InstallerImage)))
         File.WriteAllText(Path.Combine(Server.Images, InstallerImage), "not a gzip archive")

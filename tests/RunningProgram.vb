@@ -17,6 +17,8 @@ Public Class RunningProgram
     Private Shared ReadOnly UiThread As Thread = StartUiThread()
 
     Private Shared Function StartUiThread() As Thread
+        ' As .NET does under a debugger: a control touched off its own thread throws.
+        Control.CheckForIllegalCrossThreadCalls = True
         Dim runner As New Thread(Sub()
                                      For Each program In Programs.GetConsumingEnumerable()
                                          program()
