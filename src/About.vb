@@ -5,4 +5,8 @@ Public Class About
         ' Hide keeps this form alive; only closing Installer ends the application.
         Me.Hide()
     End Sub
+
+    Private Sub About_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        Installer.Show()
+    End Sub
 End Class

@@ -13,6 +13,11 @@ Public Class WindowTests
             program.WaitForWindow("CrystalHD Linux for AppleTV Installer")
             Assert.True(program.Read(program.Installer, Function() program.Installer.Visible))
             Assert.False(program.Read(about, Function() about.Visible))
+
+            ' Closing About with its title bar button also brings the installer back.
+            program.ClickLink(program.Installer, "AboutLnk")
+            program.Act(program.WaitForWindow("About"), AddressOf about.Close)
+            Assert.True(RunningProgram.Eventually(Function() program.Read(program.Installer, Function() program.Installer.Visible)))
         End Using
     End Sub
 
