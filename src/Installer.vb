@@ -154,15 +154,14 @@ Public Class Installer
             Try
                 'extract image, then add requested landing page
                 SevenZip.SevenZipBase.SetLibraryPath("7z.dll")
-                Dim extractor As New SevenZipExtractor("image.img.gz")
-
-                extractor.ExtractArchive(AppDomain.CurrentDomain.BaseDirectory)
+                Using extractor As New SevenZipExtractor("image.img.gz")
+                    extractor.ExtractArchive(AppDomain.CurrentDomain.BaseDirectory)
+                End Using
                 Dim idestring As Byte() = Encoding.UTF8.GetBytes(DistroChoice)
-                Dim fs As New BinaryWriter(IO.File.Open("installer.img", FileMode.Open, FileAccess.ReadWrite))
-
-                fs.BaseStream.Seek(&H27205000, SeekOrigin.Begin)
-                fs.Write(idestring)
-                fs.Close()
+                Using fs As New BinaryWriter(IO.File.Open("installer.img", FileMode.Open, FileAccess.ReadWrite))
+                    fs.BaseStream.Seek(&H27205000, SeekOrigin.Begin)
+                    fs.Write(idestring)
+                End Using
             Catch
                 ErrorOccured = True
             End Try
@@ -191,8 +190,9 @@ Public Class Installer
 
     Private Sub ImgDlWrkr_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles ImgDlWrkr.DoWork
         Try
-            Dim imgdl As New System.Net.WebClient
-            imgdl.DownloadFile(New Uri(ImageURL), "image.img.gz")
+            Using imgdl As New System.Net.WebClient
+                imgdl.DownloadFile(New Uri(ImageURL), "image.img.gz")
+            End Using
         Catch
             ErrorOccured = True
         End Try

@@ -16,6 +16,7 @@ End Class
 
 Public Class SevenZipExtractor
     Inherits SevenZipBase
+    Implements IDisposable
     Private ReadOnly ArchiveFileName As String
 
     Public Sub New(ByVal archiveFileName As String)
@@ -32,5 +33,9 @@ Public Class SevenZipExtractor
                 entry.WriteToFile(Path.Combine(directory, Path.GetFileName(name)), New ExtractionOptions With {.Overwrite = True})
             Next
         End Using
+    End Sub
+
+    ' Each extraction opens and closes the archive itself: nothing is left to release.
+    Public Sub Dispose() Implements IDisposable.Dispose
     End Sub
 End Class
