@@ -90,6 +90,8 @@ Public Class RunningProgram
         Dim box = WaitForWindow(title)
         Dim text = CStr(Part(box, "msgbox_text"))
         box.Invoke(New Action(AddressOf box.Close))
+        ' The box's handle goes once its modal loop has ended.
+        Eventually(Function() Not box.IsHandleCreated)
         Return text
     End Function
 
