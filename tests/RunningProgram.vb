@@ -95,7 +95,7 @@ Public Class RunningProgram
         Return text
     End Function
 
-    ' Waits for what the program does once a message box is closed.
+    ' Waits up to 10 s for what the program does in its own time.
     Public Shared Function Eventually(ByVal check As Func(Of Boolean)) As Boolean
         Dim deadline = DateTime.Now.AddSeconds(10)
         Do Until check() OrElse DateTime.Now > deadline

@@ -28,10 +28,7 @@ Public Class WindowTests
         Environment.SetEnvironmentVariable("PATH", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "stubs") & Path.PathSeparator & Environment.GetEnvironmentVariable("PATH"))
         Using program As New RunningProgram()
             program.ClickLink(program.Installer, "DonateLnk")
-            Dim deadline = DateTime.Now.AddSeconds(30)
-            Do While File.ReadAllText(log) = "" AndAlso DateTime.Now < deadline
-                Threading.Thread.Sleep(100)
-            Loop
+            RunningProgram.Eventually(Function() File.ReadAllText(log) <> "")
             Assert.Equal("http://www.atvlinux.example/donate.php?code=cb-windows&iname=Crystalbuntu%20Development%20Donation", File.ReadAllText(log).Trim())
         End Using
         File.Delete(log)
