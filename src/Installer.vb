@@ -86,7 +86,7 @@ Public Class Installer
             End If
         Next
         If DeviceID = 0 Then
-            Dim MsgCtx = MessageBox.Show("Please select a device to image!", "Error - no device selected", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show("Please select a device to image!", "Error - no device selected", MessageBoxButtons.OK, MessageBoxIcon.Error)
             GoBtn.Enabled = True
             Return False
         Else
