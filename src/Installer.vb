@@ -21,27 +21,27 @@ Public Class Installer
         usbit32.FindVolumes()
         'Declare variables
         Dim ulDeviceID As UInteger, ulSize As ULong
-        Dim Vendor, Name, Folder, SerNum As StringBuilder
+        Dim FileSystem, Name, Folder, SerNum As StringBuilder
         Dim BufSize As Integer = 100
 
         'Get Disk Device information
         ulDeviceID = usbit32.GetFirstDevice(1)
 
         Name = New StringBuilder(BufSize)
-        Vendor = New StringBuilder(BufSize)
+        FileSystem = New StringBuilder(BufSize)
         Folder = New StringBuilder(BufSize)
         SerNum = New StringBuilder(BufSize)
 
         Do While ulDeviceID
             usbit32.GetFriendlyName(ulDeviceID, Name, BufSize)
-            usbit32.GetVolumeFS(ulDeviceID, Vendor, BufSize)
+            usbit32.GetVolumeFS(ulDeviceID, FileSystem, BufSize)
             usbit32.GetVolumePath(ulDeviceID, Folder, BufSize)
             ulSize = usbit32.GetDeviceSize(ulDeviceID) / 1024 / 1024
             usbit32.GetSerialNumber(ulDeviceID, SerNum, BufSize)
-            Dim drives = New ListViewItem
-            drives.Text = ulDeviceID.ToString
-            drives.SubItems.Add(Name.ToString)
-            DevicesList.Items.Add(drives)
+            Dim drive = New ListViewItem
+            drive.Text = ulDeviceID.ToString
+            drive.SubItems.Add(Name.ToString)
+            DevicesList.Items.Add(drive)
             ulDeviceID = usbit32.GetNextDevice(1)
         Loop
     End Sub
